@@ -1,0 +1,3 @@
+Public Partial Class RGPD_Button
+
+End Class
