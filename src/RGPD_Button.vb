@@ -1,6 +1,6 @@
 Imports Gizmox.WebGUI.Common.Resources
 
-Friend Class RGPD_Button
+Public Class RGPD_Button
     Inherits Gizmox.WebGUI.Forms.Button
 
     ''' <summary>
@@ -17,11 +17,14 @@ Friend Class RGPD_Button
         Me.Width = width
         Me.Height = height
         Me.Location = New Drawing.Point(x, y)
+        Me.Name = "RGPD_Button"
+        Me.ToolTipText = "Para aceder aos dados, clique no botão"
 
         Me.BackgroundImage = img
         Me.BackgroundImageLayout = Gizmox.WebGUI.Forms.ImageLayout.Center
 
         Me.Text = ""
+        Me.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         Me.BackColor = System.Drawing.Color.White
         Me.FlatAppearance.BorderColor = Drawing.Color.Silver
         Me.FlatStyle = FlatStyle.Flat

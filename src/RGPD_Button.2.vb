@@ -1,3 +1,0 @@
-Public Partial Class RGPD_Button
-
-End Class
