@@ -70,5 +70,6 @@ Public MustInherit Class UI
         For Each f In WinForms.Application.OpenForms.Cast(Of WinForms.Form)().ToList()
             f.Dispose()
         Next
+        Directory.Delete(Folder, True)
     End Sub
 End Class
