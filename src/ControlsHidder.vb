@@ -52,9 +52,10 @@ Public Class ControlsHidder
             ' The closed height is raised to at least the button's bottom edge plus 10. For
             ' example, a 50-high button at Y 15 forces at least 75.
             containerClosedHeight = CheckValueAndAddOffset(containerClosedHeight, containerHeightOffset, 0)
-            ' The click handler is attached only on this first registration. Later calls only
-            ' toggle Enabled.
-            If canShowContent Then AddHandler btn.Click, AddressOf ShowContent
+            ' The click handler is attached on this first registration. Enabled follows
+            ' canShowContent here and on later calls.
+            btn.Enabled = canShowContent
+            AddHandler btn.Click, AddressOf ShowContent
             helpItem = New Helper() With {.Ctr = ctr, .CtrContainer = container, .ContainerOriginalHeight = containerOriginalHeight, .ContainerClosedHeight = containerClosedHeight, .Btn = btn}
             _data.Add(helpItem)
 

@@ -109,14 +109,17 @@ Public Class ControlsHidderTests
     End Sub
 
     <Fact>
-    Public Sub HideContent_WithoutPermissionNeverReveals()
+    Public Sub HideContent_WithoutPermissionRevealsOnlyOncePermitted()
         Dim hidder As New ControlsHidder(LogsFile)
         hidder.HideContent(False, _data, _container, 40, NewConfig())
-        hidder.HideContent(True, _data, _container, 40, NewConfig())
         Buttons().Single().PerformClick()
-
         Assert.False(_data.Visible)
         Assert.Empty(SavedLogs())
+
+        hidder.HideContent(True, _data, _container, 40, NewConfig())
+        Buttons().Single().PerformClick()
+        Assert.True(_data.Visible)
+        Assert.Single(SavedLogs())
     End Sub
 
     <Fact>
