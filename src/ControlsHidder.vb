@@ -52,20 +52,19 @@ Public Class ControlsHidder
             ' The closed height is raised to at least the button's bottom edge plus 10. For
             ' example, a 50-high button at Y 15 forces at least 75.
             containerClosedHeight = CheckValueAndAddOffset(containerClosedHeight, containerHeightOffset, 0)
-            ' The click handler is attached on this first registration. Enabled follows
-            ' canShowContent here and on later calls.
-            btn.Enabled = canShowContent
+            ' The click handler is attached once, on this first registration. Enabled, set below
+            ' on every call, decides whether a click reveals.
             AddHandler btn.Click, AddressOf ShowContent
             helpItem = New Helper() With {.Ctr = ctr, .CtrContainer = container, .ContainerOriginalHeight = containerOriginalHeight, .ContainerClosedHeight = containerClosedHeight, .Btn = btn}
             _data.Add(helpItem)
 
             container.Height = containerClosedHeight
         Else
-            helpItem.Btn.Enabled = canShowContent
             ' On repeat calls the stored closed height applies, and the new containerClosedHeight
             ' argument is ignored.
             container.Height = helpItem.ContainerClosedHeight
         End If
+        helpItem.Btn.Enabled = canShowContent
         container.Enabled = True
         ctr.Visible = False
         ' The latest LogConfig replaces any earlier one, so the most recent call decides what gets
