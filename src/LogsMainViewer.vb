@@ -101,7 +101,7 @@ Public Class LogsMainViewer
         End If
     End Sub
 
-    Private Sub LogsSearcher_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub LogsMainViewer_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         StylesDefault.SetButtonStyle(btnConsultasA)
         StylesDefault.SetButtonStyle(btnConsultasPor)
         StylesDefault.SetButtonStyle(btnBack)
