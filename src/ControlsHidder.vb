@@ -30,8 +30,8 @@ Public Class ControlsHidder
 
     Public Sub New(connectionString As String)
         _rgpdLogger = New RGPD_Logger(connectionString)
-        _btnLargeImageHandler = MyResources.GetImage("dados_sensiveis_large_gray.png")
-        _btnSmallImageHandler = MyResources.GetImage("dados_sensiveis_small_gray.png")
+        _btnLargeImageHandler = MyResources.GetImage(MyResources.DadosSensiveisLargeFileName)
+        _btnSmallImageHandler = MyResources.GetImage(MyResources.DadosSensiveisSmallFileName)
     End Sub
 
     Public Sub HideContent(canShowContent As Boolean, ctr As Control, container As Control, containerClosedHeight As Integer, logConfig As LogConfig)
