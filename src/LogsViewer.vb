@@ -115,9 +115,9 @@ Public Class LogsViewer
     End Sub
 
     Private Sub ShowDetalhe(log As RGPD_Log)
-        Dim foo As New LogDetalhes
-        foo.Populate(log)
-        foo.Dock = DockStyle.Fill
+        Dim detalhes As New LogDetalhes
+        detalhes.Populate(log)
+        detalhes.Dock = DockStyle.Fill
         Dim win As New Form With {
             .Text = "Visualizar detalhe",
             .Width = 600,
@@ -127,7 +127,7 @@ Public Class LogsViewer
             .FormBorderStyle = Gizmox.WebGUI.Forms.FormBorderStyle.FixedToolWindow,
             .StartPosition = FormStartPosition.CenterScreen
         }
-        win.Controls.Add(foo)
+        win.Controls.Add(detalhes)
         win.ShowDialog()
     End Sub
 
