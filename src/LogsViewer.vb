@@ -24,8 +24,7 @@ Public Class LogsViewer
 
         Me._tipoConsulta = tipoConsulta
 
-        Dim img As Resources.AssemblyResourceHandle = MyResources.GetImage(MyResources.VisualizarFileName)
-        Me.colDetalhes.Image = img
+        Me.colDetalhes.Image = MyResources.GetImage(MyResources.VisualizarFileName)
 
         Fill(logs)
 
@@ -56,13 +55,11 @@ Public Class LogsViewer
         Me.dg.Rows.Clear()
         Me.dg.ClearSelection()
 
-        Dim t As RGPD_TipoConsulta = Me._tipoConsulta
-
         Dim export As New List(Of String)
         For Each l As RGPD_Log In logs
             ' The name column shows the other party: the user for a titular search, the first
             ' titular for a user search.
-            Dim n As String = If(t = RGPD_TipoConsulta.PorTitular, l.EntidadeUtilizador.Nome, l.GetFirstEntidadeTitular.Nome)
+            Dim n As String = If(Me._tipoConsulta = RGPD_TipoConsulta.PorTitular, l.EntidadeUtilizador.Nome, l.GetFirstEntidadeTitular.Nome)
             Dim i As Integer = Me.dg.Rows.Add(
                 n,
                 l.Data.ToString("dd-MM-yyyy HH:mm:ss"),
@@ -102,11 +99,9 @@ Public Class LogsViewer
         If Me.colNome.Index = e.ColumnIndex Then
             If Me._onSearchEntidade IsNot Nothing Then
                 If Me._tipoConsulta = RGPD_TipoConsulta.PorTitular Then
-                    Dim ent As RGPD_LOG_Entidade = l.EntidadeUtilizador
-                    Me._onSearchEntidade(ent, RGPD_TipoConsulta.PorUtilizador)
+                    Me._onSearchEntidade(l.EntidadeUtilizador, RGPD_TipoConsulta.PorUtilizador)
                 ElseIf Me._tipoConsulta = RGPD_TipoConsulta.PorUtilizador Then
-                    Dim ent As RGPD_LOG_Entidade = l.GetFirstEntidadeTitular
-                    Me._onSearchEntidade(ent, RGPD_TipoConsulta.PorTitular)
+                    Me._onSearchEntidade(l.GetFirstEntidadeTitular, RGPD_TipoConsulta.PorTitular)
                 End If
             End If
         ElseIf Me.colDetalhes.Index = e.ColumnIndex Then
